@@ -246,7 +246,7 @@ Public Class AlvaLor
 
             ActionCount = "13"
            
-            If xmlnode1.Attributes("CustomerCode").Value = "" And Not Val(xmlnode1.Attributes("CustomerCode").Value) = 0 Then
+            If xmlnode1.Attributes("CustomerCode").Value = "" Or Val(xmlnode1.Attributes("CustomerCode").Value) = 0 Then
                 Address.Remove(0, Address.Length)
                 Address.Append("Phone No:")
             End If
@@ -333,9 +333,9 @@ Public Class AlvaLor
             sw.WriteLine()
 
 
-            ' A missing order record gives an advance of 0 instead of ending the print. Any other
-            ' error still ends it.
-            If Not xmlnode1.Attributes("OrderDate").Value = "" Then
+            ' A bill without an order, or a missing order record, gives an advance of 0 instead of
+            ' ending the print. Any other error still ends it.
+            If Not xmlnode1.Attributes.GetNamedItem("OrderDate") Is Nothing AndAlso Not xmlnode1.Attributes("OrderDate").Value = "" Then
                 Try
                     OrderHeaderRecord = New Fennoren.Shopaid.Data4Sql.OrderHeader("StoreCode=" & Print_StoreCode & " AND OrderDate='" & SqlText(xmlnode1.Attributes("OrderDate").Value) & "' AND OrderSeries='" & SqlText(xmlnode1.Attributes("OrderSeries").Value) & "' AND OrderNumber=" & xmlnode1.Attributes("OrderNumber").Value, Con)
                     ADVANCEAMOUNT = OrderHeaderRecord.AdvanceAmount

@@ -8,6 +8,8 @@ Namespace Fennoren.Web.Util4BillPrint
         Public Shared Function GetBillCopyHeader4Print(ByVal Con As DbConnection, ByVal Keys As Hashtable, ByVal Decimals As Integer) As String
             Dim Bill = RowsXml(Con, "SELECT h.CustomerCode, c.CustomerName, BillTime, TotalItems, printf('%.*f', @Decimals, ROD) AS ROD, OrderDate, OrderNumber, OrderSeries FROM BillHeader h LEFT JOIN Customer c ON c.CustomerCode = h.CustomerCode" & BillFilter, "BillInfo", "BillHeader", WithDecimals(Keys, Decimals))
             If Not Bill.HasElements Then Throw New ApplicationException("Bill not found.")
+            ' As in the host's XML, a bill not made from an order has no order attributes.
+            Bill.Elements().Attributes().Where(Function(A) A.Value = "" AndAlso A.Name.LocalName.StartsWith("Order")).Remove()
             Return Bill.ToString()
         End Function
 
