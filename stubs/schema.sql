@@ -1,5 +1,5 @@
 -- Stand-in for the host's SQL Server database: the tables and columns that the plug-in and the
--- stand-ins in this folder read. Dates are text yyyy-MM-dd; NULL reads as "".
+-- stand-ins in this folder read. Dates are text yyyy-MM-dd; NULL reads as "", but a bill without an order has no order attributes.
 CREATE TABLE Store (StoreCode INTEGER PRIMARY KEY, StoreBrandName TEXT, Address1 TEXT, Address2 TEXT, Address3 TEXT,
     CityName TEXT, Pincode TEXT, LandLine TEXT, TINNumber TEXT, CSTNumber TEXT, BillFooterMessage1 TEXT, BillFooterMessage2 TEXT);
 CREATE TABLE Customer (CustomerCode INTEGER PRIMARY KEY, CustomerName TEXT, BAAddress1 TEXT, BAAddress2 TEXT, BAAddress3 TEXT,
