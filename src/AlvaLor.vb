@@ -26,11 +26,6 @@ Public Class AlvaLor
     Private Print_Type As String
     Private Print_FilePath As String
     Private Print_Mode As String
-    Private PrintResult As String = "1"
-
-    Private Con As DbConnection
-    Private Cmd As DbCommand
-    Private ParentFolderName As String
 
     Private OPMS As Option4Store
     Private ForwardFeedLen As Integer
@@ -41,21 +36,18 @@ Public Class AlvaLor
     Private OPM As OptionParameter
 
     Function CreatePrint() As Object Implements Interfaces.IBillPrint.CreatePrint
-        Dim PaidAmount As Double
         Dim Balance As Double
         Dim Result As String = ""
         Dim cmd As DbCommand
         Dim Con As DbConnection
         Dim oxmlNode As XmlNode
         Dim DocHeader, DocDetails, DocStore, DocCustomer As XmlDocument
-        Dim xmlStreamHeader, xmlStreamDetails, xmlStoreStream, xmlCustomerstream As String
+        Dim xmlStoreStream, xmlCustomerstream As String
         Dim xmlnode1 As XmlNode
         Dim Item As XmlNode
         Dim ProductList As XmlNodeList
-        Dim DiscountNode, AdvanceNode As XmlNode
         Dim xmlnode3 As XmlNode
         Dim HWMView As String
-        Dim Hashtable As Hashtable
         Dim NumberSeriesRecord As NumberSeries
         Dim OrderHeaderRecord As OrderHeader
         Dim OpGroup As OptionGroup
@@ -66,9 +58,6 @@ Public Class AlvaLor
         Dim LineLen As Integer = 40
         Dim Message1 As String
         Dim TotalQuantity As Integer = 0
-        Dim ItemNode As XmlNode
-        Dim ItemList As XmlNodeList
-        Dim TotalAmount As Double
         Dim ADVANCEAMOUNT As Double
         Dim sw As StreamWriter
         Dim fs As FileStream
@@ -151,7 +140,6 @@ Public Class AlvaLor
             ActionCount = "7"
 
 
-            Dim sLine As String
 
 
             ' Message1 becomes the file name. Series "A" and number 123 give "A123.txt".
