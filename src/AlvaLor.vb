@@ -27,33 +27,33 @@ Public Class AlvaLor
     Private Print_FilePath As String
     Private Print_Mode As String
 
-    Private OPMS As Option4Store
+    Private StoreOption As Option4Store
     Private ForwardFeedLen As Integer
     Private ReverseFeedLen As Integer
     Private BottomLines As Integer
     Private TopLines As Integer
     Private NoofLines As Integer
-    Private OPM As OptionParameter
+    Private GeneralOption As OptionParameter
 
     Function CreatePrint() As Object Implements Interfaces.IBillPrint.CreatePrint
         Dim Balance As Double
-        Dim Result As String = ""
+        Dim StoreName As String = ""
         Dim cmd As DbCommand
         Dim Con As DbConnection
-        Dim oxmlNode As XmlNode
+        Dim StoreNode As XmlNode
         Dim DocHeader, DocDetails, DocStore, DocCustomer As XmlDocument
         Dim xmlStoreStream, xmlCustomerstream As String
-        Dim xmlnode1 As XmlNode
+        Dim BillHeaderNode As XmlNode
         Dim Item As XmlNode
         Dim ProductList As XmlNodeList
-        Dim xmlnode3 As XmlNode
-        Dim HWMView As String
+        Dim CustomerNode As XmlNode
+        Dim BillHeaderXml As String
         Dim NumberSeriesRecord As NumberSeries
         Dim OrderHeaderRecord As OrderHeader
         Dim OpGroup As OptionGroup
-        Dim RESULTXML As String
-        Dim Ropara As XmlNode
-        Dim RESULTDOC As New XmlDocument
+        Dim BillDetailXml As String
+        Dim PrintPatientParameter As XmlNode
+        Dim BillOptionsDoc As New XmlDocument
         ' Width in characters of every printed line.
         Dim LineLen As Integer = 40
         Dim Message1 As String
@@ -87,13 +87,13 @@ Public Class AlvaLor
             Message1 = Trim(Print_TransactionSeries) & Trim(Print_TransactionNumber)
 
 
-            HWMView = Fennoren.Web.Util4BillPrint.BillPrintHelper.GetBillCopyHeader4Print(Con, HashSql, 2)
+            BillHeaderXml = Fennoren.Web.Util4BillPrint.BillPrintHelper.GetBillCopyHeader4Print(Con, HashSql, 2)
             ActionCount = "3"
-            RESULTXML = Fennoren.Web.Util4BillPrint.BillPrintHelper.GetBillCopyDetail4Print(Con, HashSql, 2)
+            BillDetailXml = Fennoren.Web.Util4BillPrint.BillPrintHelper.GetBillCopyDetail4Print(Con, HashSql, 2)
             DocHeader = New XmlDocument
-            DocHeader.LoadXml(HWMView)
+            DocHeader.LoadXml(BillHeaderXml)
             DocDetails = New XmlDocument
-            DocDetails.LoadXml(RESULTXML)
+            DocDetails.LoadXml(BillDetailXml)
             ActionCount = "4"
           
             ' An Integer equals Nothing when it is 0. So store code 0 skips loading DocStore, the
@@ -106,37 +106,37 @@ Public Class AlvaLor
                     DocStore = New XmlDocument
                     DocStore.LoadXml(xmlStoreStream)
                 Else
-                    Throw New ApplicationException(HWMView & " - ssp_GetStoreDetails4PrintOut")
+                    Throw New ApplicationException(BillHeaderXml & " - ssp_GetStoreDetails4PrintOut")
                 End If
             End If
 
-            oxmlNode = DocStore.DocumentElement.SelectSingleNode("//StoreDetails/Store")
+            StoreNode = DocStore.DocumentElement.SelectSingleNode("//StoreDetails/Store")
 
             ActionCount = "5"
-            xmlnode1 = DocHeader.DocumentElement.SelectSingleNode("//BillInfo/BillHeader")
-            Dim CustomerCode As String = xmlnode1.Attributes("CustomerCode").Value
+            BillHeaderNode = DocHeader.DocumentElement.SelectSingleNode("//BillInfo/BillHeader")
+            Dim CustomerCode As String = BillHeaderNode.Attributes("CustomerCode").Value
             ' When the customer code is empty, missing or numerically zero, no customer record is
-            ' read and xmlnode3 stays unset. The customer block further down relies on the same
+            ' read and CustomerNode stays unset. The customer block further down relies on the same
             ' test.
             If Not CustomerCode = "" And Not CustomerCode Is Nothing And Not Val(CustomerCode) = 0 Then
                 xmlCustomerstream = Helper.GetResult4StoredProcedure("ssp_GetCustomerDetails4PrintOut", CustomerCode)
                 If xmlCustomerstream.Contains("<CustomerDetails>") Then
                     DocCustomer = New XmlDocument
                     DocCustomer.LoadXml(xmlCustomerstream)
-                    xmlnode3 = DocCustomer.DocumentElement.SelectSingleNode("//CustomerDetails/Customer")
+                    CustomerNode = DocCustomer.DocumentElement.SelectSingleNode("//CustomerDetails/Customer")
                 Else
-                    Throw New ApplicationException(HWMView & " - ssp_GetCustomerDetails4PrintOut")
+                    Throw New ApplicationException(BillHeaderXml & " - ssp_GetCustomerDetails4PrintOut")
                 End If
             End If
 
             ActionCount = "6"
-            xmlnode1 = DocHeader.DocumentElement.SelectSingleNode("//BillInfo/BillHeader")
+            BillHeaderNode = DocHeader.DocumentElement.SelectSingleNode("//BillInfo/BillHeader")
             ProductList = DocDetails.DocumentElement.SelectNodes("//BillInfo/Product")
 
             OpGroup = New OptionGroup("OptionGroupDescription = 'Bill'", Con)
             NumberSeriesRecord = New Fennoren.Shopaid.Data4Sql.NumberSeries("SeriesName = '" & SqlText(Print_TransactionSeries) & "'", Con)
-            RESULTDOC.LoadXml(OpGroup.GetOptionParametersXML(Print_StoreCode))
-            Ropara = RESULTDOC.SelectSingleNode("//BillOptions/Parameter[@ParameterKey = 'PrintPatient']")
+            BillOptionsDoc.LoadXml(OpGroup.GetOptionParametersXML(Print_StoreCode))
+            PrintPatientParameter = BillOptionsDoc.SelectSingleNode("//BillOptions/Parameter[@ParameterKey = 'PrintPatient']")
             ActionCount = "7"
 
 
@@ -156,10 +156,10 @@ Public Class AlvaLor
 
             sw = New StreamWriter(fs)
 
-            If oxmlNode.Attributes("StoreBrandName").Value <> "" Then
-                Result = oxmlNode.Attributes("StoreBrandName").Value
+            If StoreNode.Attributes("StoreBrandName").Value <> "" Then
+                StoreName = StoreNode.Attributes("StoreBrandName").Value
             Else
-                Result = Fennoren.Shopaid.Data4Sql.Setup.GetClientName(Con)
+                StoreName = Fennoren.Shopaid.Data4Sql.Setup.GetClientName(Con)
 
             End If
 
@@ -175,39 +175,39 @@ Public Class AlvaLor
             ' LineLen. A 10-character name pads to 25, giving 15 leading spaces. An 11-character
             ' name gives 25.5, which rounds to 26. Text of 40 or more characters comes out
             ' unpadded. The escape prefix is written before the padding and is not counted in it.
-            sw.WriteLine(Chr(27) + "M" + Result.PadLeft((Result.Length / 2) + (LineLen / 2)))
+            sw.WriteLine(Chr(27) + "M" + StoreName.PadLeft((StoreName.Length / 2) + (LineLen / 2)))
             Dim Address As New StringBuilder
 
 
-            If Not oxmlNode.Attributes("Address1").Value = "" Then sw.WriteLine(oxmlNode.Attributes("Address1").Value.PadLeft((oxmlNode.Attributes("Address1").Value.Length / 2) + (LineLen / 2)))
-            If Not oxmlNode.Attributes("Address2").Value = "" Then sw.WriteLine(oxmlNode.Attributes("Address2").Value.PadLeft((oxmlNode.Attributes("Address2").Value.Length / 2) + (LineLen / 2)))
-            If Not oxmlNode.Attributes("Address3").Value = "" Then sw.WriteLine(oxmlNode.Attributes("Address3").Value.PadLeft((oxmlNode.Attributes("Address3").Value.Length / 2) + (LineLen / 2)))
+            If Not StoreNode.Attributes("Address1").Value = "" Then sw.WriteLine(StoreNode.Attributes("Address1").Value.PadLeft((StoreNode.Attributes("Address1").Value.Length / 2) + (LineLen / 2)))
+            If Not StoreNode.Attributes("Address2").Value = "" Then sw.WriteLine(StoreNode.Attributes("Address2").Value.PadLeft((StoreNode.Attributes("Address2").Value.Length / 2) + (LineLen / 2)))
+            If Not StoreNode.Attributes("Address3").Value = "" Then sw.WriteLine(StoreNode.Attributes("Address3").Value.PadLeft((StoreNode.Attributes("Address3").Value.Length / 2) + (LineLen / 2)))
 
             ActionCount = "9"
-            If Not oxmlNode.Attributes("CityName").Value = "" Then Address.Append(oxmlNode.Attributes("CityName").Value)
-            If Not oxmlNode.Attributes("Pincode").Value = "" Then Address.Append(" " & oxmlNode.Attributes("Pincode").Value)
+            If Not StoreNode.Attributes("CityName").Value = "" Then Address.Append(StoreNode.Attributes("CityName").Value)
+            If Not StoreNode.Attributes("Pincode").Value = "" Then Address.Append(" " & StoreNode.Attributes("Pincode").Value)
             ' The city line is written even when empty, so the header always has this line. The
             ' phone and tax lines below do the same and are cut to LineLen.
             sw.WriteLine(Address.ToString.PadLeft((Address.Length / 2) + (LineLen / 2)))
             Address.Remove(0, Address.Length)
-            If Not oxmlNode.Attributes("LandLine").Value = "" Then Address.Append("PH: " & oxmlNode.Attributes("LandLine").Value)
+            If Not StoreNode.Attributes("LandLine").Value = "" Then Address.Append("PH: " & StoreNode.Attributes("LandLine").Value)
             sw.WriteLine(Left(Address.ToString.PadLeft((LineLen / 2) + (Address.ToString.Length / 2)), LineLen))
             Address.Remove(0, Address.Length)
             ' Only the part of TINNumber before the first comma is printed.
-            If Not oxmlNode.Attributes("TINNumber").Value = "" Then Address.Append("TIN No:" & oxmlNode.Attributes("TINNumber").Value.Split(","c)(0))
-            If Not oxmlNode.Attributes("CSTNumber").Value = "" Then Address.Append(" CST No:" & oxmlNode.Attributes("CSTNumber").Value)
+            If Not StoreNode.Attributes("TINNumber").Value = "" Then Address.Append("TIN No:" & StoreNode.Attributes("TINNumber").Value.Split(","c)(0))
+            If Not StoreNode.Attributes("CSTNumber").Value = "" Then Address.Append(" CST No:" & StoreNode.Attributes("CSTNumber").Value)
             sw.WriteLine(Left(Address.ToString.PadLeft((LineLen / 2) + (Address.ToString.Length / 2)), LineLen))
             Address.Remove(0, Address.Length)
 
             ActionCount = "10"
             sw.WriteLine()
 
-            If Not xmlnode1.Attributes("CustomerCode").Value = "" And Not Val(xmlnode1.Attributes("CustomerCode").Value) = 0 Then
-                sw.WriteLine(Left("Name:" & xmlnode1.Attributes("CustomerName").Value, LineLen))
-                If Not xmlnode3.Attributes("BAAddress1").Value = "" Or Not xmlnode3.Attributes("BAAddress2").Value = "" Then sw.WriteLine(Left("Address:" & xmlnode3.Attributes("BAAddress1").Value, LineLen).PadRight(LineLen))
-                If Not xmlnode3.Attributes("BAAddress2").Value = "" Or Not xmlnode3.Attributes("BAAddress3").Value = "" Then sw.WriteLine(Left(xmlnode3.Attributes("BAAddress2").Value & " " & xmlnode3.Attributes("BAAddress3").Value, LineLen).PadRight(LineLen))
-                If Not xmlnode3.Attributes("BACity").Value = "" Then sw.WriteLine(Left(xmlnode3.Attributes("BACity").Value & " " & xmlnode3.Attributes("BAPinCode").Value, 40).PadRight(LineLen))
-                If Not xmlnode3.Attributes("BAMobile").Value = "" Then sw.WriteLine(Left("Phone No:" & xmlnode3.Attributes("BAMobile").Value, LineLen).PadRight(LineLen))
+            If Not BillHeaderNode.Attributes("CustomerCode").Value = "" And Not Val(BillHeaderNode.Attributes("CustomerCode").Value) = 0 Then
+                sw.WriteLine(Left("Name:" & BillHeaderNode.Attributes("CustomerName").Value, LineLen))
+                If Not CustomerNode.Attributes("BAAddress1").Value = "" Or Not CustomerNode.Attributes("BAAddress2").Value = "" Then sw.WriteLine(Left("Address:" & CustomerNode.Attributes("BAAddress1").Value, LineLen).PadRight(LineLen))
+                If Not CustomerNode.Attributes("BAAddress2").Value = "" Or Not CustomerNode.Attributes("BAAddress3").Value = "" Then sw.WriteLine(Left(CustomerNode.Attributes("BAAddress2").Value & " " & CustomerNode.Attributes("BAAddress3").Value, LineLen).PadRight(LineLen))
+                If Not CustomerNode.Attributes("BACity").Value = "" Then sw.WriteLine(Left(CustomerNode.Attributes("BACity").Value & " " & CustomerNode.Attributes("BAPinCode").Value, 40).PadRight(LineLen))
+                If Not CustomerNode.Attributes("BAMobile").Value = "" Then sw.WriteLine(Left("Phone No:" & CustomerNode.Attributes("BAMobile").Value, LineLen).PadRight(LineLen))
 
                 ActionCount = "11"
 
@@ -215,11 +215,11 @@ Public Class AlvaLor
                 ' Checks that the attribute exists before reading it. This order lookup filters by
                 ' date, number and series. The advance lookup further down also filters by store
                 ' code.
-                If xmlnode1.Attributes.GetNamedItem("OrderDate") Is Nothing = False Then
-                    If Not xmlnode1.Attributes("OrderDate").Value = "" Then
+                If BillHeaderNode.Attributes.GetNamedItem("OrderDate") Is Nothing = False Then
+                    If Not BillHeaderNode.Attributes("OrderDate").Value = "" Then
                         ' SqlText doubles single quotes in the quoted values. OrderNumber is
                         ' inserted unquoted, so it must be numeric.
-                        OrderHeaderRecord = New Fennoren.Shopaid.Data4Sql.OrderHeader("OrderDate='" & SqlText(xmlnode1.Attributes("OrderDate").Value) & "' AND OrderNumber=" & xmlnode1.Attributes("OrderNumber").Value & " AND OrderSeries ='" & SqlText(xmlnode1.Attributes("OrderSeries").Value) & "'", Con)
+                        OrderHeaderRecord = New Fennoren.Shopaid.Data4Sql.OrderHeader("OrderDate='" & SqlText(BillHeaderNode.Attributes("OrderDate").Value) & "' AND OrderNumber=" & BillHeaderNode.Attributes("OrderNumber").Value & " AND OrderSeries ='" & SqlText(BillHeaderNode.Attributes("OrderSeries").Value) & "'", Con)
                         sw.WriteLine(Left("Name:" & OrderHeaderRecord.CustomerName, LineLen))
                         If Not OrderHeaderRecord.BillingAddress1 = "" Or Not OrderHeaderRecord.BillingAddress2 = "" Then sw.WriteLine(Left("Address:" & OrderHeaderRecord.BillingAddress1, LineLen).PadRight(LineLen))
                         If Not OrderHeaderRecord.BillingAddress2 = "" Or Not OrderHeaderRecord.BillingAddress3 = "" Then sw.WriteLine(Left(OrderHeaderRecord.BillingAddress2 & " " & OrderHeaderRecord.BillingAddress3, LineLen).PadRight(LineLen))
@@ -234,7 +234,7 @@ Public Class AlvaLor
 
             ActionCount = "13"
            
-            If xmlnode1.Attributes("CustomerCode").Value = "" Or Val(xmlnode1.Attributes("CustomerCode").Value) = 0 Then
+            If BillHeaderNode.Attributes("CustomerCode").Value = "" Or Val(BillHeaderNode.Attributes("CustomerCode").Value) = 0 Then
                 Address.Remove(0, Address.Length)
                 Address.Append("Phone No:")
             End If
@@ -251,11 +251,11 @@ Public Class AlvaLor
             ActionCount = "15"
             ' "hh:mmtt" gives 12-hour time, so 14:05 prints as "02:05PM". CDate parses BillTime
             ' using the current culture.
-            Address.Append("No:" & Message1.PadRight(10) & " Time:" & Format(CDate(xmlnode1.Attributes("BillTime").Value), "hh:mmtt") & " " & (" Date:" & Print_TransactionDate.ToString("dd-MMM-yyyy")).PadLeft(15))
+            Address.Append("No:" & Message1.PadRight(10) & " Time:" & Format(CDate(BillHeaderNode.Attributes("BillTime").Value), "hh:mmtt") & " " & (" Date:" & Print_TransactionDate.ToString("dd-MMM-yyyy")).PadLeft(15))
             sw.WriteLine(Address.ToString & vbCrLf)
-            If xmlnode1.Attributes.GetNamedItem("OrderDate") Is Nothing = False Then
-                If Not xmlnode1.Attributes("OrderDate").Value = "" Then
-                    sw.WriteLine("O.No:" & xmlnode1.Attributes("OrderNumber").Value.PadRight(10) & " " & (" O.Date:" & Format(CDate(xmlnode1.Attributes("OrderDate").Value), "dd/MM/yyyy")).PadLeft(10))
+            If BillHeaderNode.Attributes.GetNamedItem("OrderDate") Is Nothing = False Then
+                If Not BillHeaderNode.Attributes("OrderDate").Value = "" Then
+                    sw.WriteLine("O.No:" & BillHeaderNode.Attributes("OrderNumber").Value.PadRight(10) & " " & (" O.Date:" & Format(CDate(BillHeaderNode.Attributes("OrderDate").Value), "dd/MM/yyyy")).PadLeft(10))
                 End If
             End If
 
@@ -323,9 +323,9 @@ Public Class AlvaLor
 
             ' A bill without an order, or a missing order record, gives an advance of 0 instead of
             ' ending the print. Any other error still ends it.
-            If Not xmlnode1.Attributes.GetNamedItem("OrderDate") Is Nothing AndAlso Not xmlnode1.Attributes("OrderDate").Value = "" Then
+            If Not BillHeaderNode.Attributes.GetNamedItem("OrderDate") Is Nothing AndAlso Not BillHeaderNode.Attributes("OrderDate").Value = "" Then
                 Try
-                    OrderHeaderRecord = New Fennoren.Shopaid.Data4Sql.OrderHeader("StoreCode=" & Print_StoreCode & " AND OrderDate='" & SqlText(xmlnode1.Attributes("OrderDate").Value) & "' AND OrderSeries='" & SqlText(xmlnode1.Attributes("OrderSeries").Value) & "' AND OrderNumber=" & xmlnode1.Attributes("OrderNumber").Value, Con)
+                    OrderHeaderRecord = New Fennoren.Shopaid.Data4Sql.OrderHeader("StoreCode=" & Print_StoreCode & " AND OrderDate='" & SqlText(BillHeaderNode.Attributes("OrderDate").Value) & "' AND OrderSeries='" & SqlText(BillHeaderNode.Attributes("OrderSeries").Value) & "' AND OrderNumber=" & BillHeaderNode.Attributes("OrderNumber").Value, Con)
                     ADVANCEAMOUNT = OrderHeaderRecord.AdvanceAmount
                 Catch ex As OrderHeaderNotFoundException
                     ADVANCEAMOUNT = 0
@@ -345,7 +345,7 @@ Public Class AlvaLor
 
             ' "FIXED" prints two decimals, so 1234.5 becomes "1234.50". The parts 6 + 5 + 5 + 6 +
             ' 8 + 10 fill the 40 columns.
-            sw.WriteLine("Items:" & xmlnode1.Attributes("TotalItems").Value.PadLeft(5) & " Qty:" & CStr(TotalBilledQuantity).PadLeft(6) & " Amount:" & Format(CDbl(Amount), "FIXED").PadLeft(10))
+            sw.WriteLine("Items:" & BillHeaderNode.Attributes("TotalItems").Value.PadLeft(5) & " Qty:" & CStr(TotalBilledQuantity).PadLeft(6) & " Amount:" & Format(CDbl(Amount), "FIXED").PadLeft(10))
 
             If TotalDiscountAmount <> 0 Then
                 ' A label padded to 29 plus an 11-wide value ends at column 40. The total lines
@@ -354,10 +354,10 @@ Public Class AlvaLor
             End If
             sw.WriteLine("E.&O.E." & "Received Amt:".PadLeft(22) & Format(CDbl(ADVANCEAMOUNT), "FIXED").PadLeft(11))
             sw.WriteLine("BalancePaid:".PadLeft(29) & Format(CDbl(Balance), "FIXED").PadLeft(11))
-            sw.WriteLine("ROD:".PadLeft(29) & Format(Val(xmlnode1.Attributes("ROD").Value), "FIXED").PadLeft(11))
+            sw.WriteLine("ROD:".PadLeft(29) & Format(Val(BillHeaderNode.Attributes("ROD").Value), "FIXED").PadLeft(11))
             ' Net amount is Amount minus discount plus round-off. Example: 500.00 - 20.00 + 0.40 =
             ' 480.40. The advance is not deducted here either.
-            sw.WriteLine("S.O:" & "NetAmount:".PadLeft(25) & Format(CDbl(Amount) - TotalDiscountAmount + Val(xmlnode1.Attributes("ROD").Value), "FIXED").PadLeft(11))
+            sw.WriteLine("S.O:" & "NetAmount:".PadLeft(25) & Format(CDbl(Amount) - TotalDiscountAmount + Val(BillHeaderNode.Attributes("ROD").Value), "FIXED").PadLeft(11))
 
             ActionCount = "21"
             For i As Integer = 1 To LineLen
@@ -429,39 +429,39 @@ Public Class AlvaLor
     Public Sub PrintFeedLines(ByVal Con As DbConnection)
         Try
             Try
-                OPMS = New Option4Store("OptionGroupID=2 AND ParameterID=62 AND StoreCode=" & Print_StoreCode, Con)
-                ReverseFeedLen = Val(OPMS.StoreSpecificValue)
+                StoreOption = New Option4Store("OptionGroupID=2 AND ParameterID=62 AND StoreCode=" & Print_StoreCode, Con)
+                ReverseFeedLen = Val(StoreOption.StoreSpecificValue)
             Catch ex As Option4StoreNotFoundException
-                OPM = New OptionParameter("ParameterKey = 'ReverseFeed'", Con)
-                ReverseFeedLen = Val(OPM.ParameterValue)
+                GeneralOption = New OptionParameter("ParameterKey = 'ReverseFeed'", Con)
+                ReverseFeedLen = Val(GeneralOption.ParameterValue)
             End Try
             Try
-                OPMS = New Option4Store("OptionGroupID=2 AND ParameterID=74 AND StoreCode=" & Print_StoreCode, Con)
-                TopLines = Val(OPMS.StoreSpecificValue)
+                StoreOption = New Option4Store("OptionGroupID=2 AND ParameterID=74 AND StoreCode=" & Print_StoreCode, Con)
+                TopLines = Val(StoreOption.StoreSpecificValue)
             Catch ex As Option4StoreNotFoundException
-                OPM = New OptionParameter("ParameterKey = 'LinesTopSkip'", Con)
-                TopLines = Val(OPM.ParameterValue)
+                GeneralOption = New OptionParameter("ParameterKey = 'LinesTopSkip'", Con)
+                TopLines = Val(GeneralOption.ParameterValue)
             End Try
             Try
-                OPMS = New Option4Store("OptionGroupID=2 AND ParameterID=76 AND StoreCode=" & Print_StoreCode, Con)
-                NoofLines = Val(OPMS.StoreSpecificValue)
+                StoreOption = New Option4Store("OptionGroupID=2 AND ParameterID=76 AND StoreCode=" & Print_StoreCode, Con)
+                NoofLines = Val(StoreOption.StoreSpecificValue)
             Catch ex As Option4StoreNotFoundException
-                OPM = New OptionParameter("ParameterKey = 'LinesPerPage'", Con)
-                NoofLines = Val(OPM.ParameterValue)
+                GeneralOption = New OptionParameter("ParameterKey = 'LinesPerPage'", Con)
+                NoofLines = Val(GeneralOption.ParameterValue)
             End Try
             Try
-                OPMS = New Option4Store("OptionGroupID=2 AND ParameterID=75 AND StoreCode=" & Print_StoreCode, Con)
-                BottomLines = Val(OPMS.StoreSpecificValue)
+                StoreOption = New Option4Store("OptionGroupID=2 AND ParameterID=75 AND StoreCode=" & Print_StoreCode, Con)
+                BottomLines = Val(StoreOption.StoreSpecificValue)
             Catch ex As Option4StoreNotFoundException
-                OPM = New OptionParameter("ParameterKey = 'LinesBottomSkip'", Con)
-                BottomLines = Val(OPM.ParameterValue)
+                GeneralOption = New OptionParameter("ParameterKey = 'LinesBottomSkip'", Con)
+                BottomLines = Val(GeneralOption.ParameterValue)
             End Try
             Try
-                OPMS = New Option4Store("OptionGroupID=2 AND ParameterID=61 AND StoreCode=" & Print_StoreCode, Con)
-                ForwardFeedLen = Val(OPMS.StoreSpecificValue)
+                StoreOption = New Option4Store("OptionGroupID=2 AND ParameterID=61 AND StoreCode=" & Print_StoreCode, Con)
+                ForwardFeedLen = Val(StoreOption.StoreSpecificValue)
             Catch ex As Option4StoreNotFoundException
-                OPM = New OptionParameter("ParameterKey = 'ForwardFeed'", Con)
-                ForwardFeedLen = Val(OPM.ParameterValue)
+                GeneralOption = New OptionParameter("ParameterKey = 'ForwardFeed'", Con)
+                ForwardFeedLen = Val(GeneralOption.ParameterValue)
 
             End Try
         Catch ex As Exception
