@@ -206,7 +206,7 @@ Public Class AlvaLor
                 sw.WriteLine(Left("Name:" & BillHeaderNode.Attributes("CustomerName").Value, LineLen))
                 If Not CustomerNode.Attributes("BAAddress1").Value = "" Or Not CustomerNode.Attributes("BAAddress2").Value = "" Then sw.WriteLine(Left("Address:" & CustomerNode.Attributes("BAAddress1").Value, LineLen).PadRight(LineLen))
                 If Not CustomerNode.Attributes("BAAddress2").Value = "" Or Not CustomerNode.Attributes("BAAddress3").Value = "" Then sw.WriteLine(Left(CustomerNode.Attributes("BAAddress2").Value & " " & CustomerNode.Attributes("BAAddress3").Value, LineLen).PadRight(LineLen))
-                If Not CustomerNode.Attributes("BACity").Value = "" Then sw.WriteLine(Left(CustomerNode.Attributes("BACity").Value & " " & CustomerNode.Attributes("BAPinCode").Value, 40).PadRight(LineLen))
+                If Not CustomerNode.Attributes("BACity").Value = "" Then sw.WriteLine(Left(CustomerNode.Attributes("BACity").Value & " " & CustomerNode.Attributes("BAPinCode").Value, LineLen).PadRight(LineLen))
                 If Not CustomerNode.Attributes("BAMobile").Value = "" Then sw.WriteLine(Left("Phone No:" & CustomerNode.Attributes("BAMobile").Value, LineLen).PadRight(LineLen))
 
                 ActionCount = "11"
@@ -215,7 +215,7 @@ Public Class AlvaLor
                 ' Checks that the attribute exists before reading it. This order lookup filters by
                 ' date, number and series. The advance lookup further down also filters by store
                 ' code.
-                If BillHeaderNode.Attributes.GetNamedItem("OrderDate") Is Nothing = False Then
+                If BillHeaderNode.Attributes.GetNamedItem("OrderDate") IsNot Nothing Then
                     If Not BillHeaderNode.Attributes("OrderDate").Value = "" Then
                         ' SqlText doubles single quotes in the quoted values. OrderNumber is
                         ' inserted unquoted, so it must be numeric.
@@ -223,7 +223,7 @@ Public Class AlvaLor
                         sw.WriteLine(Left("Name:" & OrderHeaderRecord.CustomerName, LineLen))
                         If Not OrderHeaderRecord.BillingAddress1 = "" Or Not OrderHeaderRecord.BillingAddress2 = "" Then sw.WriteLine(Left("Address:" & OrderHeaderRecord.BillingAddress1, LineLen).PadRight(LineLen))
                         If Not OrderHeaderRecord.BillingAddress2 = "" Or Not OrderHeaderRecord.BillingAddress3 = "" Then sw.WriteLine(Left(OrderHeaderRecord.BillingAddress2 & " " & OrderHeaderRecord.BillingAddress3, LineLen).PadRight(LineLen))
-                        If Not OrderHeaderRecord.BillingCity = "" Then sw.WriteLine(Left(OrderHeaderRecord.BillingCity, 40).PadRight(LineLen))
+                        If Not OrderHeaderRecord.BillingCity = "" Then sw.WriteLine(Left(OrderHeaderRecord.BillingCity, LineLen).PadRight(LineLen))
                         If Not OrderHeaderRecord.ContactNumber = "" Then sw.WriteLine(Left("Phone No:" & OrderHeaderRecord.ContactNumber, LineLen).PadRight(LineLen))
                     End If
                 End If
@@ -253,7 +253,7 @@ Public Class AlvaLor
             ' using the current culture.
             Address.Append("No:" & Message1.PadRight(10) & " Time:" & Format(CDate(BillHeaderNode.Attributes("BillTime").Value), "hh:mmtt") & " " & (" Date:" & Print_TransactionDate.ToString("dd-MMM-yyyy")).PadLeft(15))
             sw.WriteLine(Address.ToString & vbCrLf)
-            If BillHeaderNode.Attributes.GetNamedItem("OrderDate") Is Nothing = False Then
+            If BillHeaderNode.Attributes.GetNamedItem("OrderDate") IsNot Nothing Then
                 If Not BillHeaderNode.Attributes("OrderDate").Value = "" Then
                     sw.WriteLine("O.No:" & BillHeaderNode.Attributes("OrderNumber").Value.PadRight(10) & " " & (" O.Date:" & Format(CDate(BillHeaderNode.Attributes("OrderDate").Value), "dd/MM/yyyy")).PadLeft(10))
                 End If
@@ -345,19 +345,19 @@ Public Class AlvaLor
 
             ' "FIXED" prints two decimals, so 1234.5 becomes "1234.50". The parts 6 + 5 + 5 + 6 +
             ' 8 + 10 fill the 40 columns.
-            sw.WriteLine("Items:" & BillHeaderNode.Attributes("TotalItems").Value.PadLeft(5) & " Qty:" & CStr(TotalBilledQuantity).PadLeft(6) & " Amount:" & Format(CDbl(Amount), "FIXED").PadLeft(10))
+            sw.WriteLine("Items:" & BillHeaderNode.Attributes("TotalItems").Value.PadLeft(5) & " Qty:" & CStr(TotalBilledQuantity).PadLeft(6) & " Amount:" & Format(Amount, "FIXED").PadLeft(10))
 
             If TotalDiscountAmount <> 0 Then
                 ' A label padded to 29 plus an 11-wide value ends at column 40. The total lines
                 ' that follow use the same split.
-                sw.WriteLine("Discount:".PadLeft(29) & Format(CDbl(TotalDiscountAmount), "FIXED").PadLeft(11))
+                sw.WriteLine("Discount:".PadLeft(29) & Format(TotalDiscountAmount, "FIXED").PadLeft(11))
             End If
-            sw.WriteLine("E.&O.E." & "Received Amt:".PadLeft(22) & Format(CDbl(ADVANCEAMOUNT), "FIXED").PadLeft(11))
-            sw.WriteLine("BalancePaid:".PadLeft(29) & Format(CDbl(Balance), "FIXED").PadLeft(11))
+            sw.WriteLine("E.&O.E." & "Received Amt:".PadLeft(22) & Format(ADVANCEAMOUNT, "FIXED").PadLeft(11))
+            sw.WriteLine("BalancePaid:".PadLeft(29) & Format(Balance, "FIXED").PadLeft(11))
             sw.WriteLine("ROD:".PadLeft(29) & Format(Val(BillHeaderNode.Attributes("ROD").Value), "FIXED").PadLeft(11))
             ' Net amount is Amount minus discount plus round-off. Example: 500.00 - 20.00 + 0.40 =
             ' 480.40. The advance is not deducted here either.
-            sw.WriteLine("S.O:" & "NetAmount:".PadLeft(25) & Format(CDbl(Amount) - TotalDiscountAmount + Val(BillHeaderNode.Attributes("ROD").Value), "FIXED").PadLeft(11))
+            sw.WriteLine("S.O:" & "NetAmount:".PadLeft(25) & Format(Amount - TotalDiscountAmount + Val(BillHeaderNode.Attributes("ROD").Value), "FIXED").PadLeft(11))
 
             ActionCount = "21"
             For i As Integer = 1 To LineLen
