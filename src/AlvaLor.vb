@@ -323,7 +323,7 @@ Public Class AlvaLor
 
             ' A bill without an order, or a missing order record, gives an advance of 0 instead of
             ' ending the print. Any other error still ends it.
-            If Not BillHeaderNode.Attributes.GetNamedItem("OrderDate") Is Nothing AndAlso Not BillHeaderNode.Attributes("OrderDate").Value = "" Then
+            If BillHeaderNode.Attributes.GetNamedItem("OrderDate") IsNot Nothing AndAlso Not BillHeaderNode.Attributes("OrderDate").Value = "" Then
                 Try
                     OrderHeaderRecord = New Fennoren.Shopaid.Data4Sql.OrderHeader("StoreCode=" & Print_StoreCode & " AND OrderDate='" & SqlText(BillHeaderNode.Attributes("OrderDate").Value) & "' AND OrderSeries='" & SqlText(BillHeaderNode.Attributes("OrderSeries").Value) & "' AND OrderNumber=" & BillHeaderNode.Attributes("OrderNumber").Value, Con)
                     ADVANCEAMOUNT = OrderHeaderRecord.AdvanceAmount
